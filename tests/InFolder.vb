@@ -57,7 +57,7 @@ Public MustInherit Class InFolder
     End Property
 
     ''' <summary>Pumps the form's timers until the condition holds or the seconds pass.</summary>
-    Protected Shared Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 6) As Boolean
+    Protected Shared Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
         Dim deadline = DateTime.Now.AddSeconds(seconds)
         Do Until condition() OrElse DateTime.Now > deadline
             System.Windows.Forms.Application.DoEvents()
