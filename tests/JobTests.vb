@@ -97,10 +97,10 @@ Public Class JobTests
     End Sub
 
     <Theory>
-    <InlineData("1", "True")>
-    <InlineData("0", "none")>
-    Public Sub F2_asks_for_a_pause_when_flag_8_is_on(ByVal flag8 As String, ByVal written As String)
-        Open("checkvalue=" & Flags(1).Remove(7, 1).Insert(7, flag8))
+    <InlineData(True, "True")>
+    <InlineData(False, "none")>
+    Public Sub F2_asks_for_a_pause_when_flag_8_is_on(ByVal flag8 As Boolean, ByVal written As String)
+        Open("checkvalue=" & If(flag8, Flags(1, 8), Flags(1)))
         ' Windows delivers the hotkey; here the message is handed to the form's window procedure.
         Dim hotkey As Object() = {Message.Create(addIn.form.Handle, Frm_tixing.WM_HOTKEY, IntPtr.Zero, IntPtr.Zero)}
         GetType(Frm_tixing).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(addIn.form, hotkey)
