@@ -6,7 +6,7 @@ Module iniset
     ''' <summary>
     ''' "readpart" gives the key's value in the section, or value when there is none; "write" sets
     ''' key=value in the section, making the file and the section where missing; "delall" removes the
-    ''' whole section. Both give True.
+    ''' whole section; write and delall give True.
     ''' </summary>
     Function inifile(ByVal mode As String, ByVal file As String, ByVal section As String, ByVal key As String, ByVal value As String) As Object
         Dim lines As New List(Of String)
