@@ -453,7 +453,7 @@ Public Class Frm_tixing
                 Timer6.Enabled = False
 
                 Time_all_int = 150
-                cur_time = 15000
+                cur_time = 150000
                 Label2.Text = ""
                 Label4.Text = "0"
 

@@ -32,6 +32,7 @@ Public Time_all As Date
     Private Const OPEN_EXISTING As Integer = 3
     Private Const FILE_ATTRIBUTE_NORMAL As Integer = &H80
     Private Const INVALID_HANDLE_VALUE As Integer = -1
+    Private Const ERROR_SHARING_VIOLATION As Integer = 32
 
     Public Declare Function CreateFile Lib "kernel32" Alias "CreateFileA" (ByVal lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByVal lpSecurityAttributes As String, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As Integer) As Integer
     Public Declare Function CloseHandle Lib "kernel32" Alias "CloseHandle" (ByVal hObject As Integer) As Integer
@@ -43,9 +44,9 @@ Public Function IsFileRun(ByVal pFile As String) As Boolean
     Dim hFile As Long
     Dim secAttr As String = vbNullString
     hFile = CreateFile(pFile, accessMode, shareMode, secAttr, OPEN_EXISTING, FILE_ATTRIBUTE_NORMAL, 0)
-    ' Opening with share mode 0 fails while another process holds the file open, as a running exe
-    ' does. A missing file also fails, so callers check Dir first.
-    isRunning = hFile = INVALID_HANDLE_VALUE
+    ' Opening with share mode 0 fails with a sharing violation while another process holds the file
+    ' open, as a running exe does. Any other failure, such as access denied, is not a running exe.
+    isRunning = hFile = INVALID_HANDLE_VALUE And Err.LastDllError = ERROR_SHARING_VIOLATION
     CloseHandle(CInt(hFile))
     Return isRunning
 End Function
@@ -407,6 +408,7 @@ Sub Time_three_process() 'EndEvent = 3
 End Sub
 
 Sub timer2_endEvent_two() 'process in time 0 and time over
+    On Error Resume Next
     Err.Clear()
     Dim showCount As Integer, zoom As Integer, i As Integer, cc As String, newMeetName As String
     Dim wshshell As Object

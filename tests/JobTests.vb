@@ -32,9 +32,12 @@ Public Class JobTests
         Assert.Equal("True", Reg("HKEY_CURRENT_USER\PPTandtime\timershow"))
     End Sub
 
-    <Fact>
-    Public Sub EndEvent_1_ends_the_show_at_0()
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub EndEvent_1_ends_the_show_at_0(ByVal meetingWritten As Boolean)
         Open("Time_all=0:00:02;EndEvent=1;checkvalue=" & Flags(1))
+        If Not meetingWritten Then registry.RegDelete("HKEY_CURRENT_USER\PPTandtime\meeting")
         app.ActivePresentation.SlideShowSettings.Run()
         Assert.True(WaitFor(Function() Ended))
     End Sub
