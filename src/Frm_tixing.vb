@@ -48,9 +48,9 @@ Public Class Frm_tixing
         Dim reg As Boolean
         ' Modifier 0 means the key alone, with no Alt, Ctrl or Shift. The result of the call is
         ' not checked.
-        reg = RegisterHotKey(Me.Handle, 0, 0, &H71)
+        reg = RegisterHotKey(Me.Handle, 0, 0, Keys.F2)
         '注册F3快捷键
-        reg = RegisterHotKey(Me.Handle, 1, 0, &H72)
+        reg = RegisterHotKey(Me.Handle, 1, 0, Keys.F3)
 
     End Sub
 

@@ -93,7 +93,7 @@ Sub showtime()
         Dim t As String
 
             t = "工具属性，需计时程序随PPT程序一并运行" & vbCr & vbCr & "pptclock.exe未运行或被杀毒软件禁用" & vbCr & vbCr & "请退出放映打开时钟设置程序运行程序修复命令，，再进行幻灯片演示" & vbCr & vbCr & "还不显示时钟，请重新安装程序" & vbCr & vbCr & "并在杀毒软件对pptclock.exe程序设置为白名单或添加信任"
-            MsgBox(t, 0, "提示")
+            MsgBox(t, vbOKOnly, "提示")
 
 
         Dim mpath As String, filesize As Integer, filesize1 As Integer
@@ -102,11 +102,11 @@ Sub showtime()
         ' The clock is started only when its size on disk equals the derived size. Otherwise the
         ' message is all the user gets.
         If filesize1 = getfilesize("left") Then
-            num = ShellExecute(0, "Open", ppt_path & "pptclock.exe", "", "", 1)
+            num = ShellExecute(0, "Open", ppt_path & "pptclock.exe", "", "", SW_SHOWNORMAL)
             ' ShellExecute returns 32 or less on failure, so this falls back to Shell with a
             ' window that does not take focus.
             If num <= 32 Then
-                Shell(ppt_path & "pptclock.exe", 4)
+                Shell(ppt_path & "pptclock.exe", vbNormalNoFocus)
             End If
         End If
     End If
@@ -153,9 +153,9 @@ Sub addright_menu()
     ' FileLen raises an error when the clock is missing, so clear it before the comparison.
     Err.Clear()
     If filesize1 = getfilesize("left") Then
-        num = ShellExecute(0, "Open", ppt_path & "pptclock.exe", "", "", 1)
+        num = ShellExecute(0, "Open", ppt_path & "pptclock.exe", "", "", SW_SHOWNORMAL)
         If num <= 32 Then
-            Shell(ppt_path & "pptclock.exe", 4)
+            Shell(ppt_path & "pptclock.exe", vbNormalNoFocus)
         End If
     End If
 End Sub
