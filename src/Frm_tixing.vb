@@ -73,14 +73,14 @@ Public Class Frm_tixing
                     On Error Resume Next
                     Dim wShell As Object
                     wShell = CreateObject("WSCRIPT.SHELL")
-                    Dim value_1 As Integer = wShell.RegRead("HKEY_CURRENT_USER\PPTandtime\exitpptpd")
+                    Dim exitpptpd As Integer = wShell.RegRead("HKEY_CURRENT_USER\PPTandtime\exitpptpd")
                     If Err.Number <> 0 Then
-                        value_1 = 0
+                        exitpptpd = 0
                     End If
                     wShell = Nothing
                     ' The pause request is written only when exitpptpd is 1 and flag 8 of
                     ' checkvalue is "1". A read failure counts as 0.
-                    If value_1 = 1 And Mid(Menu_ppt.checkvalue, 8, 1) = "1" Then
+                    If exitpptpd = 1 And Mid(Menu_ppt.checkvalue, 8, 1) = "1" Then
                         Dim timerpath As String = Menu_ppt.pathget
                         Dim ssfileinit_1 As String = timerpath + "TimeData.db"
                         Dim ss_1 As Boolean = iniset.inifile("write", ssfileinit_1, "timepause", "timerpause", CStr(True))
@@ -218,11 +218,11 @@ Public Class Frm_tixing
         On Error Resume Next
         Err.Clear()
         Dim wShell As Object = CreateObject("WSCRIPT.SHELL")
-        Dim value_1 As Integer = wShell.RegRead("HKEY_CURRENT_USER\PPTandtime\exitpptpd")
+        Dim exitpptpd As Integer = wShell.RegRead("HKEY_CURRENT_USER\PPTandtime\exitpptpd")
         wShell = Nothing
-        ' A missing exitpptpd value leaves value_1 at 0, so the countdown stops unless that value
+        ' A missing exitpptpd value leaves it at 0, so the countdown stops unless that value
         ' is set to nonzero.
-        If value_1 = 0 Then
+        If exitpptpd = 0 Then
 
             Timer1.Enabled = False
             Timer2.Enabled = False
@@ -336,14 +336,14 @@ Public Class Frm_tixing
         Err.Clear()
 
         Dim wShell As Object
-        Dim value_1 As Boolean = False
+        Dim pagetime As Boolean = False
         wShell = CreateObject("WSCRIPT.SHELL")
         ' The registry is tried first. On a read error the value comes from TimeData.db.
-        value_1 = wShell.RegRead("HKEY_CURRENT_USER\PPTandtime\pagetime")
+        pagetime = wShell.RegRead("HKEY_CURRENT_USER\PPTandtime\pagetime")
         wShell = Nothing
         If Err.Number <> 0 Then
             Err.Clear()
-            value_1 = Trim(iniset.inifile("readpart", ssfileinit, "pagetime", "pagetime", CStr(False)))
+            pagetime = Trim(iniset.inifile("readpart", ssfileinit, "pagetime", "pagetime", CStr(False)))
         End If
         ' The pagetime request is cleared from both the file and the registry on every tick, so
         ' each request is acted on at most once.
@@ -353,8 +353,8 @@ Public Class Frm_tixing
         wShell = Nothing
 
         Err.Clear()
-        If value_1 = True Then
-            value_1 = False
+        If pagetime = True Then
+            pagetime = False
             wShell = CreateObject("WSCRIPT.SHELL")
             Dim itemstring As String = wShell.RegRead("HKEY_CURRENT_USER\Software\MDBsettings\pagetitle")
             Dim itemword As String = wShell.RegRead("HKEY_CURRENT_USER\Software\MDBsettings\pageword")

@@ -20,7 +20,7 @@ Public Time_all As Date
     ''' <summary>
     ''' dwTimeout is in milliseconds, and the box closes itself when it runs out.
     ''' </summary>
-    Public Declare Function MsgBoxEx Lib "user32" Alias "MessageBoxTimeoutA" (ByVal hwnd As Integer, ByVal lpText As String, ByVal lpCaption As String, ByVal wType As MsgBoxStyle, ByVal wlange As Integer, ByVal dwTimeout As Integer) As Integer
+    Public Declare Function MsgBoxEx Lib "user32" Alias "MessageBoxTimeoutA" (ByVal hwnd As Integer, ByVal lpText As String, ByVal lpCaption As String, ByVal wType As MsgBoxStyle, ByVal wLanguageId As Integer, ByVal dwTimeout As Integer) As Integer
 
     Public pptAppl As PowerPoint.Application
 
@@ -410,12 +410,12 @@ End Sub
 Sub timer2_endEvent_two() 'process in time 0 and time over
     On Error Resume Next
     Err.Clear()
-    Dim showCount As Integer, zoom As Integer, i As Integer, cc As String, newMeetName As String
+    Dim showCount As Integer, meeting As Integer, i As Integer, meetname As String
     Dim wshshell As Object
     wshshell = CreateObject("WSCRIPT.SHELL")
-    zoom = wshshell.RegRead("HKEY_CURRENT_USER\PPTandtime\meeting")
+    meeting = wshshell.RegRead("HKEY_CURRENT_USER\PPTandtime\meeting")
     wshshell = Nothing
-    If zoom = 0 Then
+    If meeting = 0 Then
         showCount = pptAppl.SlideShowWindows.Count
         ' Walk backwards, because exiting a show removes its window and shifts the later indices.
         For i = showCount To 1 Step -1
@@ -424,7 +424,7 @@ Sub timer2_endEvent_two() 'process in time 0 and time over
     Else
         Err.Clear()
         wshshell = CreateObject("WSCRIPT.SHELL")
-        cc = wshshell.RegRead("HKEY_CURRENT_USER\PPTandtime\meetname")
+        meetname = wshshell.RegRead("HKEY_CURRENT_USER\PPTandtime\meetname")
         wshshell = Nothing
         showCount = pptAppl.SlideShowWindows.Count
         For i = showCount To 1 Step -1
@@ -432,7 +432,7 @@ Sub timer2_endEvent_two() 'process in time 0 and time over
             ' name matches meetname keeps running.
             If aaa = False Then
                 pptAppl.SlideShowWindows(i).View.Exit()
-            ElseIf pptAppl.SlideShowWindows(i).Presentation.Name <> cc Then
+            ElseIf pptAppl.SlideShowWindows(i).Presentation.Name <> meetname Then
                 pptAppl.SlideShowWindows(i).View.Exit()
             End If
         Next
