@@ -45,12 +45,11 @@ Public Class Frm_tixing
 
         EndEventfour = False
         '注册全局F2快捷键F2 
-        Dim reg As Boolean
         ' Modifier 0 means the key alone, with no Alt, Ctrl or Shift. The result of the call is
         ' not checked.
-        reg = RegisterHotKey(Me.Handle, 0, 0, Keys.F2)
+        RegisterHotKey(Me.Handle, 0, 0, Keys.F2)
         '注册F3快捷键
-        reg = RegisterHotKey(Me.Handle, 1, 0, Keys.F3)
+        RegisterHotKey(Me.Handle, 1, 0, Keys.F3)
 
     End Sub
 
@@ -82,8 +81,8 @@ Public Class Frm_tixing
                     ' checkvalue is "1". A read failure counts as 0.
                     If exitpptpd = 1 And Mid(Menu_ppt.checkvalue, 8, 1) = "1" Then
                         Dim timerpath As String = Menu_ppt.pathget
-                        Dim ssfileinit_1 As String = timerpath + "TimeData.db"
-                        Dim ss_1 As Boolean = iniset.inifile("write", ssfileinit_1, "timepause", "timerpause", CStr(True))
+                        Dim ssfileinit As String = timerpath + "TimeData.db"
+                        iniset.inifile("write", ssfileinit, "timepause", "timerpause", CStr(True))
                         wShell = CreateObject("WSCRIPT.SHELL")
                         wShell.RegWrite("HKEY_CURRENT_USER\PPTandtime\timerpause", True, "REG_SZ")
                         wShell = Nothing
@@ -114,12 +113,11 @@ Public Class Frm_tixing
             Menu_ppt.getfiletime()
             Dim timerpath As String = Menu_ppt.pathget
             Dim ssfileinit As String = timerpath + "TimeData.db"
-            Dim ss As Boolean
             Dim wShell As Object
 
             If Mid(Menu_ppt.checkvalue, 1, 1) = "1" Then
                 If Mid(Menu_ppt.checkvalue, 9, 1) = "0" Then
-                    ss = iniset.inifile("write", ssfileinit, "timer", "timershow", CStr(True))
+                    iniset.inifile("write", ssfileinit, "timer", "timershow", CStr(True))
                     wShell = CreateObject("WSCRIPT.SHELL")
                     wShell.RegWrite("HKEY_CURRENT_USER\PPTandtime\timershow", True, "REG_SZ")
                     wShell = Nothing
@@ -152,7 +150,7 @@ Public Class Frm_tixing
                 Timer6.Enabled = True
                 Label4.Text = "0"
             Else
-                ss = iniset.inifile("write", ssfileinit, "timer", "timershow", CStr(False))
+                iniset.inifile("write", ssfileinit, "timer", "timershow", CStr(False))
                 Err.Clear()
                 wShell = CreateObject("WSCRIPT.SHELL")
                 wShell.RegWrite("HKEY_CURRENT_USER\PPTandtime\timershow", False, "REG_SZ")
@@ -314,7 +312,7 @@ Public Class Frm_tixing
                 End Select
 
                 Dim ssfileinit As String = timerpath + "TimeData.db"
-                iniset.inifile("delall", timerpath + "TimeData.db", "time", "", "")
+                iniset.inifile("delall", ssfileinit, "time", "", "")
                 wShell = CreateObject("WSCRIPT.SHELL")
                 wShell.RegDelete("HKEY_CURRENT_USER\PPTandtime\time")
                 wShell = Nothing
@@ -407,11 +405,9 @@ Public Class Frm_tixing
 
         Dim timerpath As String = Menu_ppt.pathget
         Dim ssfileinit As String = timerpath + "TimeData.db"
-        Dim ptitle As Integer = Menu_ppt.pptAppl.ActivePresentation.Slides.Count
-        Dim slidecount As Integer = ptitle.ToString
-        Dim ctitle As Integer = Menu_ppt.pptAppl.ActivePresentation.SlideShowWindow.View.CurrentShowPosition
-        Dim current_page As Integer = ctitle.ToString
-        Dim current_ppt As String = Menu_ppt.pptAppl.ActivePresentation.Name.ToString
+        Dim slidecount As Integer = Menu_ppt.pptAppl.ActivePresentation.Slides.Count
+        Dim current_page As Integer = Menu_ppt.pptAppl.ActivePresentation.SlideShowWindow.View.CurrentShowPosition
+        Dim current_ppt As String = Menu_ppt.pptAppl.ActivePresentation.Name
         Dim wShell As Object = CreateObject("WSCRIPT.SHELL")
         ' The shared settings are reloaded from the registry every 300 ms, so changes made there
         ' take effect within one tick.

@@ -129,7 +129,7 @@ Sub addright_menu()
     Dim ppt_path As String, filesize, filesize1, i As Integer, namemenu As String, thispptmenu As Integer, num As Integer
     ButtonEvent = New cbEvents
     For i = 1 To 95 'find menu
-        namemenu = pptAppl.CommandBars(i).Name.ToString
+        namemenu = pptAppl.CommandBars(i).Name
         Select Case (namemenu)
             Case "Slide Show"
                 thispptmenu = i
