@@ -1,10 +1,10 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The add-in's jobs, through ThisAddIn on the stand-in PowerPoint. The time-up notice (flag 20) stays
+''' What the add-in does, through ThisAddIn on the stand-in PowerPoint. The time-up notice (flag 20) stays
 ''' off, and the register value is never set: each countdown runs behind the registration cap.
 ''' </summary>
-Public Class JobTests
+Public Class AddInTests
     Inherits InFolder
 
     Private ReadOnly Property Ended As Boolean
